@@ -5,6 +5,61 @@ Imports System.Threading
 
 Namespace ServiceReference1
 
+    <System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "3.0.0.0"),  _
+     System.Runtime.Serialization.DataContractAttribute(Name:="ContactRecord", [Namespace]:="http://adventureworks.com")>  _
+    Partial Public Class ContactRecord
+        Inherits Object
+
+        Private EmailAddressField As String
+
+        <System.Runtime.Serialization.DataMemberAttribute()>  _
+        Public Property EmailAddress() As String
+            Get
+                Return Me.EmailAddressField
+            End Get
+            Set
+                Me.EmailAddressField = value
+            End Set
+        End Property
+
+        Private FirstNameField As String
+
+        <System.Runtime.Serialization.DataMemberAttribute()>  _
+        Public Property FirstName() As String
+            Get
+                Return Me.FirstNameField
+            End Get
+            Set
+                Me.FirstNameField = value
+            End Set
+        End Property
+
+        Private LastNameField As String
+
+        <System.Runtime.Serialization.DataMemberAttribute()>  _
+        Public Property LastName() As String
+            Get
+                Return Me.LastNameField
+            End Get
+            Set
+                Me.LastNameField = value
+            End Set
+        End Property
+
+        Private PhoneField As String
+
+        <System.Runtime.Serialization.DataMemberAttribute()>  _
+        Public Property Phone() As String
+            Get
+                Return Me.PhoneField
+            End Get
+            Set
+                Me.PhoneField = value
+            End Set
+        End Property
+    End Class
+
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
      System.ServiceModel.ServiceContractAttribute(ConfigurationName:="ServiceReference1.Service1", [Namespace]:="http://adventureworks.com")>  _
     Public Interface Service1
