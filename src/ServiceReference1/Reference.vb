@@ -214,7 +214,7 @@ Namespace ServiceReference1
                 ' The state passed in is the InvokeAsyncCompletedEventArgs that ClientBase builds
                 ' after the end delegate returns or throws.
                 Dim e As System.ServiceModel.ClientBase(Of Service1).InvokeAsyncCompletedEventArgs = CType(state,System.ServiceModel.ClientBase(Of Service1).InvokeAsyncCompletedEventArgs)
-                RaiseEvent GetContactsCompleted(Me, New GetContactsCompletedEventArgs(CType(e.Results,Object()), e.Error, e.Cancelled, e.UserState))
+                RaiseEvent GetContactsCompleted(Me, New GetContactsCompletedEventArgs(e.Results, e.Error, e.Cancelled, e.UserState))
             End If
         End Sub
 
